@@ -7,7 +7,7 @@ Imports System.Text
 Public Class StandardExcelToCSVConversionManager
     Inherits ExcelToCSVConverter.ExcelToCSVConverter
 
-    Public Function CreateCSVFilesFromExcelFile(ByVal fileToProcess As String) As List(Of String)
+    Public Overrides Function CreateCSVFilesFromExcelFile(ByVal fileToProcess As String) As List(Of String)
         Dim dbConn As New OleDbConnection
         Dim dbConnString As String = ""
 

@@ -219,6 +219,8 @@ Public Class mainFileProcessor
                     mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandardExcelToCSVConverter.dll")).CreateInstance("StandardExcelToCSVConverter.StandardExcelToCSVConversionManager"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case "DorvaVan.dll".ToUpper
                     mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DorvaVan.dll")).CreateInstance("DorvaVan.DorvaVan"), ExcelToCSVConverter.ExcelToCSVConverter)
+                Case "GalteNia.dll".ToUpper
+                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GalteNia.dll")).CreateInstance("GalteNia.GalteNia"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case Else
                     Throw New Exception("Invalid ExcelToCSVConverter dll: " & pExcelConverterDLLName)
             End Select

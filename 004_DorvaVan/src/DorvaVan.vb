@@ -19,7 +19,7 @@ Public Class DorvaVan
     End Sub
 
     'Returns a list of the converted file names
-    Public Function CreateCSVFilesFromExcelFile(ByVal fileToProcess As String) As List(Of String)
+    Public Overrides Function CreateCSVFilesFromExcelFile(ByVal fileToProcess As String) As List(Of String)
         Dim oleDbConnection As New System.Data.OleDb.OleDbConnection
         Dim ds As New DataSet
 

@@ -9,7 +9,7 @@ Public Class GalteNia
     '----------------------------------------------------------------------------------------------------
     'CreateCSVFilesFromExcelFile
     '----------------------------------------------------------------------------------------------------
-    Public Function CreateCSVFilesFromExcelFile(ByVal fileToProcess As String) As List(Of String)
+    Public Overrides Function CreateCSVFilesFromExcelFile(ByVal fileToProcess As String) As List(Of String)
         'open Excel file
         Dim _conn As New OleDbConnection
         Dim _strConn As String = ""
