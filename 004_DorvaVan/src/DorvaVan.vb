@@ -224,7 +224,7 @@ Public Class DorvaVan
 
         For Each column As String In pHeaderColumns
             If column.ToUpper = "PATIENT" Then
-                headerBuilder.Append("FIRSTNAME,LASTNAME,")
+                headerBuilder.Append("LASTNAME,FIRSTNAME,")
             Else
                 If column.Contains(",") Then
                     headerBuilder.Append("""" & column & """" & ",")
