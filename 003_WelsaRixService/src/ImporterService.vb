@@ -58,6 +58,7 @@ Public Class ImporterService
     Shared mThread As Thread
     Dim mHasNewFile As Boolean = True
     Dim mErrorCount As Integer = 0
+    Dim mStopRequested As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -78,6 +79,8 @@ Public Class ImporterService
     ' property at design time. Stop is a special case because code executed during
     ' shutdown must finish quickly.
     Protected Overrides Sub OnStop()
+        ' The worker ends after its current pass, which lets the process exit.
+        mStopRequested = True
         LogEvent("Service stopped.")
     End Sub
 
@@ -89,7 +92,7 @@ Public Class ImporterService
             System.IO.Directory.SetCurrentDirectory(System.AppDomain.CurrentDomain.BaseDirectory)
             ' Error counts add up across passes and are never reset, so ten errors in total stop
             ' the loop, not ten in one pass.
-            While mErrorCount <> MAX_ERROR_COUNT
+            While mErrorCount <> MAX_ERROR_COUNT AndAlso Not mStopRequested
                 mErrorCount += WelsaRix.mainFileProcessor.instance.ProcessFiles()
                 ' Waits three seconds between passes.
                 Thread.Sleep(3000)
