@@ -7,6 +7,7 @@ Imports WelsaRix
 ''' runs from the application folder, as the programs do.
 ''' </summary>
 Public MustInherit Class TestFolders
+    Implements IDisposable
 
     Protected mSourceFolder As String
 
@@ -60,6 +61,10 @@ Public MustInherit Class TestFolders
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", pName), target, True)
         Return target
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(mSourceFolder, True)
+    End Sub
 
     Protected Shared Function FindControl(Of T As Control)(ByVal pForm As Form, ByVal pName As String) As T
         Return CType(pForm.Controls.Find(pName, True)(0), T)
