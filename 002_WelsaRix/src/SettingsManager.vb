@@ -204,11 +204,15 @@ Public Class SettingsManager
         DeleteCSVSpec(parentNode)
     End Sub
 
-    Private Sub lvSourceFolders_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles lvSourceFolders.NodeMouseClick
+    Private Sub lvSourceFolders_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvSourceFolders.MouseDown
 
         If e.Button = MouseButtons.Right Then
-            ' A new menu is built on each right-click. A ToolStripItem has one owner at a time, so
-            ' adding the shared items here moves them off the menu they were last on.
+            ' A new menu is built on each right-click, on mouse-down, before the menu opens. A
+            ' ToolStripItem has one owner at a time; the shared items are taken off the menu they
+            ' were last on first, since Mono's Items.Add leaves them there, hidden.
+            For Each item As ToolStripItem In {AddCSVSpecToolStripMenuItem, DeleteDataSourceMenuItem, EditCSVSpecToolStripMenuItem, DeleteCSVSpecToolStripMenuItem}
+                If Not IsNothing(item.Owner) Then item.Owner.Items.Remove(item)
+            Next
             Dim contextMenu As New ContextMenuStrip
             If Not IsNothing(lvSourceFolders.GetNodeAt(New Point(e.X, e.Y))) Then
 
