@@ -64,4 +64,13 @@ Public Class FormsTests
         Assert.Equal(2, ReadTable(Path.Combine(mSourceFolder, "labs.mdb"), "exp_client").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub ScreenGrabNumberFollowsTheHighestSaved()
+        File.WriteAllText(Path.Combine(mSourceFolder, "screenGrab_3.jpg"), "")
+        File.WriteAllText(Path.Combine(mSourceFolder, "screenGrab_7.jpg"), "")
+        Using form As New SettingsManager
+            Assert.Equal(8, form.NextScreenGrabNumber(mSourceFolder))
+        End Using
+    End Sub
+
 End Class

@@ -24,9 +24,9 @@ Public Class ScreenGrabForm
     Public Function NextScreenGrabNumber(ByVal dirPath As String) As Integer
         Dim d As New System.IO.DirectoryInfo(dirPath)
         Dim ret As Integer = 1
-        ' Windows matches file patterns without regard to case, so "screengrab*" also finds the
-        ' "screenGrab_" files saved above.
-        For Each fi As System.IO.FileInfo In d.GetFiles("screengrab*")
+        ' The pattern has the case of the "screenGrab_" files saved above, so it finds them
+        ' where file names match with case too.
+        For Each fi As System.IO.FileInfo In d.GetFiles("screenGrab*")
             Dim fileParts() As String = fi.Name.Split("_"c)
             If fileParts.Length > 1 Then
                 ' A name whose text after the first underscore is not numeric makes CInt throw.
