@@ -33,4 +33,15 @@ Public Class ServiceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LoopStopsOnceTenErrorsArePassed()
+        For Each spec As String In {"Labs", "Meds", "Visits"}
+            WriteSpec(SpecFolder("Clinic", spec), False, "csv_setting.FileMoveSearchPattern=*", "csv_setting.FileMoveSourceFolder=" & Path.Combine(mSourceFolder, "missing"))
+        Next
+        Using service As New ImporterService
+            Assert.True(Threading.Tasks.Task.Run(AddressOf service.DoServiceStart).Wait(30000))
+        End Using
+        Assert.Contains("Maximum errors exceeded", File.ReadAllText(Directory.GetFiles(Path.Combine(mSourceFolder, "Logs")).Single()))
+    End Sub
+
 End Class

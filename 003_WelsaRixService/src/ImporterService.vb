@@ -92,12 +92,12 @@ Public Class ImporterService
             System.IO.Directory.SetCurrentDirectory(System.AppDomain.CurrentDomain.BaseDirectory)
             ' Error counts add up across passes and are never reset, so ten errors in total stop
             ' the loop, not ten in one pass.
-            While mErrorCount <> MAX_ERROR_COUNT AndAlso Not mStopRequested
+            While mErrorCount < MAX_ERROR_COUNT AndAlso Not mStopRequested
                 mErrorCount += WelsaRix.mainFileProcessor.instance.ProcessFiles()
                 ' Waits three seconds between passes.
                 Thread.Sleep(3000)
             End While
-            If mErrorCount = MAX_ERROR_COUNT Then LogEvent("Stopping service: Maximum errors exceeded. ")
+            If mErrorCount >= MAX_ERROR_COUNT Then LogEvent("Stopping service: Maximum errors exceeded. ")
         Catch ex As Exception
             LogEvent("Stopping service: " & ex.Message)
             SendEmailNotification("WelsaRix error", _
