@@ -7,7 +7,7 @@ Public Class CSVSettingsManagerTests
     Public Sub MappingRowsGiveTheirNibblerKinds()
         Dim csm As New CSVSettingsManager(SpecFolder("Clinic", "Labs"))
         Dim table As DataTable = csm.CSVSpecDS.Tables(0)
-        For Each column As String In {"DefaultValue", "MergeValue", "SplitValue"}
+        For Each column As String In {"DefaultValue", "MergeValue", "SplitValue", "ROIValue"}
             table.Columns.Add(column)
         Next
         table.Rows.Clear()
@@ -16,6 +16,7 @@ Public Class CSVSettingsManagerTests
         table.Rows.Add("exp_client", "LastName", "-2", "String", "-1", Nothing, "1,2", Nothing)
         table.Rows.Add("exp_client", "FirstName", "3", "String", "-1", Nothing, Nothing, "FirstName,LastName")
         table.Rows.Add("exp_client", "DOB", "4", "DateTime", "NA")
+        table.Rows.Add("NA", "NA", "0", "NA", "NA", Nothing, Nothing, Nothing, "ClientID")
 
         Dim parsers As List(Of CSVDataNibbler) = csm.GetParsers()
 

@@ -29,6 +29,21 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub SpecEditorKeepsRequiredMapping()
+        Dim spec As String = SpecFolder("Clinic", "Labs")
+        WriteSpec(spec, True, "exp_client.DOB=1;required=True")
+        Directory.CreateDirectory(Path.Combine(spec, "Sample File"))
+        File.WriteAllText(Path.Combine(spec, "Sample File", "sample.csv"), "Name,Birth" & vbCrLf & "Doe,1/2/1970")
+
+        Using form As New SettingsFileInterface(spec)
+            form.Show()
+            form.Close()
+        End Using
+
+        Assert.Equal("True", New CSVSettingsManager(spec).CSVSpecDS.Tables(0).Select("ElementName = 'DOB'")(0)("required"))
+    End Sub
+
+    <Fact>
     Public Sub FieldMatcherListsTemplateFieldsAndSavesConstant()
         Using form As New PDIFieldMatcher("NA", "NA", Nothing, "", New List(Of ListViewItem))
             form.Show()

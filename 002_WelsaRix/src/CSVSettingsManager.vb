@@ -113,7 +113,8 @@ Public Class CSVSettingsManager
                 ElseIf pROIValue <> "" Then
                     'if the row represents the ROI field, just add the dataElement.
                     'This allows the ROI data element to be ignored
-                    If jHelperMethods.nzStr(pRow.Item("TableName"), "", False) <> "" Then
+                    ' PDIFieldMatcher stores a filter field with no template field under the table "NA".
+                    If jHelperMethods.nzStr(pRow.Item("TableName"), "", False) <> "" AndAlso jHelperMethods.nzStr(pRow.Item("TableName"), "", False) <> "NA" Then
                         newParser = New CSVDataNibbler(jHelperMethods.nzStr(pRow.Item("TableName"), "", False), jHelperMethods.nzStr(pRow.Item("ElementName"), "", False), jHelperMethods.nzStr(pRow.Item("DataType"), "", False), jHelperMethods.nzInt(pRow.Item("ElementPosition"), -1), maxLength, pRequired)
                     Else
                         newParser = Nothing 'Do Not make a parser for this ROI field

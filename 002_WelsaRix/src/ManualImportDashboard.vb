@@ -81,7 +81,7 @@ Public Class ManualImportDashboard
 
         If dlg.ShowDialog() = DialogResult.OK AndAlso dlg.FileName <> "" Then
             txtFilePath.Text = dlg.FileName
-            ConfigManager.SetConfigValue(txtFilePath.Name, dlg.FileName)
+            ConfigManager.SetConfigValue("DefaultFilePath", dlg.FileName)
         End If
     End Sub
 

@@ -237,6 +237,8 @@ Public Class SettingsFileInterface
                     Dim lvi As New ListViewItem(New String() {"", elementPosition, field, dest})
 
                     lvi.Tag = cs
+                    ' The Required box shows the mapping's saved value; addPDIMappingRows saves it back.
+                    lvi.Checked = Not IsNothing(cs) AndAlso cs.Required
 
                     ListView1.Items.Add(lvi)
                     ' The clones form the list of source columns handed to the mapping form; later
@@ -253,6 +255,7 @@ Public Class SettingsFileInterface
 
                     Dim lvi As New ListViewItem(New String() {"", "NA", "NA", cs.PDITemplateFieldString})
                     lvi.Tag = cs
+                    lvi.Checked = cs.Required
                     ListView1.Items.Add(lvi)
                 End If
             Next
