@@ -10,7 +10,7 @@ Public Class FormsTests
     <Fact>
     Public Sub SpecEditorListsSampleColumnsAndSavesOnClose()
         Dim spec As String = SpecFolder("Clinic", "Labs")
-        WriteSpec(spec, True, "exp_client.DOB=1")
+        WriteSpec(spec, True, "exp_client.DOB=1;required=True")
         Directory.CreateDirectory(Path.Combine(spec, "Sample File"))
         File.WriteAllText(Path.Combine(spec, "Sample File", "sample.csv"), "Name,Birth,Sex" & vbCrLf & "Doe,1/2/1970,F")
 
@@ -26,21 +26,7 @@ Public Class FormsTests
         Dim rows() As DataRow = New CSVSettingsManager(spec).CSVSpecDS.Tables(0).Select("ElementPosition <> '-1'")
         Assert.Equal({"csv_setting.FileMoveSearchPattern=*.csv", "csv_setting.FileMoveSourceFolder=", "csv_setting.UseHeaderRecord=1", "exp_client.DOB=1"},
                      rows.Select(Function(r) r("TableName") & "." & r("ElementName") & "=" & r("ElementPosition").ToString).OrderBy(Function(t) t))
-    End Sub
-
-    <Fact>
-    Public Sub SpecEditorKeepsRequiredMapping()
-        Dim spec As String = SpecFolder("Clinic", "Labs")
-        WriteSpec(spec, True, "exp_client.DOB=1;required=True")
-        Directory.CreateDirectory(Path.Combine(spec, "Sample File"))
-        File.WriteAllText(Path.Combine(spec, "Sample File", "sample.csv"), "Name,Birth" & vbCrLf & "Doe,1/2/1970")
-
-        Using form As New SettingsFileInterface(spec)
-            form.Show()
-            form.Close()
-        End Using
-
-        Assert.Equal("True", New CSVSettingsManager(spec).CSVSpecDS.Tables(0).Select("ElementName = 'DOB'")(0)("required"))
+        Assert.Equal("True", rows.Single(Function(r) r("ElementName") = "DOB")("required"))
     End Sub
 
     <Fact>
