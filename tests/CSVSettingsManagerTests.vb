@@ -7,6 +7,7 @@ Public Class CSVSettingsManagerTests
     Public Sub MappingRowsGiveTheirNibblerKinds()
         Dim csm As New CSVSettingsManager(SpecFolder("Clinic", "Labs"))
         Dim table As DataTable = csm.CSVSpecDS.Tables(0)
+        Assert.Null(csm.GetROIFilterer())
         For Each column As String In {"DefaultValue", "MergeValue", "SplitValue", "ROIValue"}
             table.Columns.Add(column)
         Next

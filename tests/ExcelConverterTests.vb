@@ -20,7 +20,8 @@ Public Class ExcelConverterTests
         Dim lines() As String = File.ReadAllLines(created(0))
         Assert.Equal("ClientID,Name,DOB,Gender", lines(0))
         Assert.Equal("1,""Doe, Jane""," & #1/2/1970#.ToString & ",F", lines(1))
-        Assert.Equal("2,Roe," & #5/6/1980#.ToString & ",", lines(2))
+        Assert.Equal("2,""Roe """"Bob""""", lines(2))
+        Assert.Equal("Jr""," & #5/6/1980#.ToString & ",", lines(3))
     End Sub
 
     <Fact>
@@ -31,6 +32,13 @@ Public Class ExcelConverterTests
         Assert.Equal(3, lines.Length)
         Assert.Equal("Doe,Jane," & #1/2/1970#.ToString & ",F,ADAP," & #3/4/2020#.ToString & ",12345678901,1,15", lines(1))
         Assert.EndsWith(#3/5/2020#.ToString & ",12345678901,1,2", lines(2))
+    End Sub
+
+    <Fact>
+    Public Sub DorvaVanMergesRowsWithBlankSexAndPlan()
+        Dim lines() As String = File.ReadAllLines(Convert("DorvaVan.dll", "dorvavan_blanks.xlsx")(0))
+
+        Assert.Equal({"LASTNAME,FIRSTNAME,DOB,SEX,PLAN,FILL DATE,NDC,QTY,COPAY", "Doe,Jane," & #1/2/1970#.ToString & ",,," & #3/4/2020#.ToString & ",12345678901,1,15"}, lines)
     End Sub
 
     <Fact>
@@ -55,6 +63,22 @@ Public Class ExcelConverterTests
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GalteNia.dll"), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Other.dll"), True)
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() Convert("Other.dll", "standard.xlsx"))
         Assert.Contains("Invalid ExcelToCSVConverter dll: Other.dll", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub SplitFirstFilesAWorkbookThatFailsAsAnError()
+        ConfigManager.SetConfigValue("SplitFirst", "True")
+        Dim incoming As String = Path.Combine(mSourceFolder, "incoming")
+        Directory.CreateDirectory(incoming)
+        File.WriteAllText(Path.Combine(incoming, "bad.xlsx"), "not a workbook")
+        DataFile("standard.xlsx", incoming)
+        Dim spec As String = SpecFolder("Clinic", "Sheets")
+        WriteSpec(spec, True, "csv_setting.FileMoveSearchPattern=*csv", "csv_setting.FileMoveSourceFolder=" & incoming)
+
+        mainFileProcessor.instance.MoveSourceFiles(spec)
+
+        Assert.True(File.Exists(Path.Combine(ConfigManager.CompletedErrorsDirectory(), "bad.xlsx")))
+        Assert.True(File.Exists(Path.Combine(spec, "standard.csv")))
     End Sub
 
     <Fact>

@@ -34,6 +34,12 @@ Public Class FormsTests
         Using form As New PDIFieldMatcher("NA", "NA", Nothing, "", New List(Of ListViewItem))
             form.Show()
             Dim list As ListView = FindControl(Of ListView)(form, "ListView1")
+            Dim fieldCount As Integer = list.Items.Count
+            Dim filter As jRichTextbox = FindControl(Of jRichTextbox)(form, "txtFilterText")
+            filter.Text = "nomatch"
+            Assert.Equal(0, list.Items.Count)
+            filter.Text = ""
+            Assert.Equal(fieldCount, list.Items.Count)
             Dim dob As ListViewItem = list.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(0).Text = "exp_client" AndAlso i.SubItems(1).Text = "DOB")
             Assert.Equal("Date", dob.SubItems(2).Text)
             Dim gender As ListViewItem = list.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(0).Text = "exp_client" AndAlso i.SubItems(1).Text = "Gender")
@@ -45,6 +51,32 @@ Public Class FormsTests
             form.SaveAndClose()
 
             Assert.Equal({"exp_client", "Gender", "NA", "U"}, {form.PDIFieldMatchDetail.TableName, form.PDIFieldMatchDetail.ElementName, form.PDIFieldMatchDetail.ElementPosition, form.PDIFieldMatchDetail.DefaultValue})
+        End Using
+        ' The closed form no longer listens for source fields.
+        Assert.Null(GetType(SourceFieldSelector).GetField("SourceFieldSelectedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub FieldMatcherSplitMapping()
+        Dim setting As New CSVSetting("exp_client", "FirstName", "1", "String", "255", False)
+        setting.SplitValue = ";^FirstName;LastName"
+        Using form As New PDIFieldMatcher("1", "Name", setting, "nomatch", New List(Of ListViewItem))
+            form.Show()
+            form.SaveAndClose()
+            Assert.Equal({"exp_client", "FirstName", ";^FirstName;LastName"}, {form.PDIFieldMatchDetail.TableName, form.PDIFieldMatchDetail.ElementName, form.PDIFieldMatchDetail.SplitValue})
+        End Using
+
+        Using form As New PDIFieldMatcher("1", "Name", Nothing, "", New List(Of ListViewItem))
+            form.Show()
+            form.FieldMatchType = PDIFieldMatcher.FieldMatchType_.Split
+            FindControl(Of RichTextBox)(form, "txtDelimiter").Text = ";"
+            Dim list As ListView = FindControl(Of ListView)(form, "ListView1")
+            For Each field As String In {"SentToEmployeeLabel", "EmployeeLabel", "SentToEmployeeLabel"}
+                list.SelectedItems.Clear()
+                list.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(0).Text = "exp_appointment" AndAlso i.SubItems(1).Text = field).Selected = True
+                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+            Next
+            Assert.Equal("EmployeeLabel", FindControl(Of RichTextBox)(form, "txtDefaultValue").Text)
         End Using
     End Sub
 

@@ -46,12 +46,18 @@ Public Class ProcessingTests
 
     <Fact>
     Public Sub RequiredValueMissingInEveryRowFilesAnError()
-        File.WriteAllText(Path.Combine(mSpec, "labs.csv"), HEADER & vbCrLf & ROWS.Replace(",F,", ",,").Replace(",M,", ",,"))
-
+        Dim noGender As String = HEADER & vbCrLf & ROWS.Replace(",F,", ",,").Replace(",M,", ",,")
+        File.WriteAllText(Path.Combine(mSpec, "labs.csv"), noGender)
+        mainFileProcessor.instance.ProcessFiles()
+        ' The client record requires Gender, merged or not.
+        WriteSpec(mSpec, True, "exp_client.Gender=NA;MergeValue=4")
+        File.WriteAllText(Path.Combine(mSpec, "merged.csv"), noGender)
         mainFileProcessor.instance.ProcessFiles()
 
-        Assert.True(File.Exists(Path.Combine(ConfigManager.CompletedErrorsDirectory(), "labs.csv")))
-        Assert.False(File.Exists(Output("Clinic_labs.mdb")))
+        For Each name As String In {"labs", "merged"}
+            Assert.True(File.Exists(Path.Combine(ConfigManager.CompletedErrorsDirectory(), name & ".csv")))
+            Assert.False(File.Exists(Output("Clinic_" & name & ".mdb")))
+        Next
     End Sub
 
     <Fact>

@@ -34,6 +34,16 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub LoopEndsWhenTheServiceStops()
+        Using service As New ImporterService
+            Dim worker = Threading.Tasks.Task.Run(AddressOf service.DoServiceStart)
+            Threading.Thread.Sleep(1000)
+            GetType(ImporterService).GetMethod("OnStop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(service, Nothing)
+            Assert.True(worker.Wait(10000))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoopStopsOnceTenErrorsArePassed()
         For Each spec As String In {"Labs", "Meds", "Visits"}
             WriteSpec(SpecFolder("Clinic", spec), False, "csv_setting.FileMoveSearchPattern=*", "csv_setting.FileMoveSourceFolder=" & Path.Combine(mSourceFolder, "missing"))

@@ -27,6 +27,17 @@ Public Class SettingsManagerTests
     End Sub
 
     <Fact>
+    Public Sub EmailViewJoinsItsRecipients()
+        Dim setup As New jEmailSetup
+        setup.AddRecipient("a@example.org")
+        setup.AddRecipient("b@example.org")
+        Using view As New jEmailSetupView
+            view.Setup = setup
+            Assert.Equal("a@example.org,b@example.org", view.RecipientString())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SavedOptionsLoadBack()
         Using form As New SettingsManager
             FindControl(Of TextBox)(form, "txtDestination").Text = mSourceFolder

@@ -13,13 +13,13 @@ Public Class StandardExcelToCSVConversionManager
 
         Dim theDataSheet As DataTable
 
-        ' The extension test is case-sensitive, so ".XLS" or ".XLSX" reaches the unknown-extension
+        ' The extension test ignores case. Any other extension reaches the unknown-extension
         ' exception, which is thrown outside the Try and so is not rewrapped.
-        If Path.GetExtension(fileToProcess) = ".xls" Then
+        If Path.GetExtension(fileToProcess).ToLower = ".xls" Then
             ' HDR=Yes makes the first worksheet row supply the column names, which become the CSV
             ' header line.
             dbConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & fileToProcess & ";Extended Properties=""Excel 8.0;HDR=Yes;"""
-        ElseIf Path.GetExtension(fileToProcess) = ".xlsx" Then
+        ElseIf Path.GetExtension(fileToProcess).ToLower = ".xlsx" Then
             dbConnString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & fileToProcess & ";Extended Properties=Excel 12.0;"
         End If
 
@@ -58,11 +58,7 @@ Public Class StandardExcelToCSVConversionManager
             Dim createdCSV As StringBuilder = New StringBuilder()
 
             For Each colName As DataColumn In oneDataSet.Tables(0).Columns
-                If colName.ColumnName.Contains(",") Then
-                    createdCSV.Append(ControlChars.Quote & colName.ColumnName & ControlChars.Quote & ",")
-                Else
-                    createdCSV.Append(colName.ColumnName & ",")
-                End If
+                createdCSV.Append(CSVField(colName.ColumnName) & ",")
             Next
 
             'replace the last comma with a newline
@@ -74,11 +70,7 @@ Public Class StandardExcelToCSVConversionManager
                     Dim cellValue As Object = itemArray(itemIndex)
                     ' A DBNull cell gives an empty string here, so blank cells become empty
                     ' fields.
-                    If cellValue.ToString.Contains(",") Then
-                        createdCSV.Append(ControlChars.Quote & cellValue.ToString & ControlChars.Quote & ",")
-                    Else
-                        createdCSV.Append(cellValue.ToString & ",")
-                    End If
+                    createdCSV.Append(CSVField(cellValue.ToString) & ",")
                 Next
                 ' Swaps this row's trailing comma for a newline.
                 createdCSV.Replace(",", Environment.NewLine, createdCSV.Length - 1, 1)

@@ -268,7 +268,7 @@ Public Class AllscriptsFileProcessor
                     Dim dbManager As TDI_AccessDBManager
                     If System.IO.File.Exists(mDestinationFilePath) Then
                         fileSuffix += 1
-                        Dim newDestinationFilePath As String = mDestinationFilePath.Replace(".mdb", "_" & fileSuffix & ".mdb")
+                        Dim newDestinationFilePath As String = System.IO.Path.ChangeExtension(mDestinationFilePath, Nothing) & "_" & fileSuffix & System.IO.Path.GetExtension(mDestinationFilePath)
                         dbManager = New TDI_AccessDBManager(newDestinationFilePath)
                     Else
                         dbManager = New TDI_AccessDBManager(mDestinationFilePath)
@@ -301,7 +301,7 @@ Public Class AllscriptsFileProcessor
                     dbManager = New TDI_AccessDBManager(mDestinationFilePath)
                 Else
                     fileSuffix += 1
-                    Dim newDestinationFilePath As String = mDestinationFilePath.Replace(".mdb", "_" & fileSuffix & ".mdb")
+                    Dim newDestinationFilePath As String = System.IO.Path.ChangeExtension(mDestinationFilePath, Nothing) & "_" & fileSuffix & System.IO.Path.GetExtension(mDestinationFilePath)
                     dbManager = New TDI_AccessDBManager(newDestinationFilePath)
                     dbManager.SetupTemplateFile("")
                 End If
@@ -340,6 +340,8 @@ Public Class AllscriptsFileProcessor
 
         For Each client As CSV_Client In clientList.Records
             Dim newTranslatorClientPK As String = client.PK 'In-database PK doesn't match translator PK
+            ' Each client maps to its own PK until a match in the database says otherwise.
+            ProcessedClientPKs(client.PK) = client.PK
             Try
                 ' Apostrophes are doubled to fit the DataTable.Select filter syntax.
                 Dim result() As System.Data.DataRow = ds.Tables(0).Select("cln_first_name='" & Replace(client.FirstName, "'", "''") & "' AND cln_last_name='" & Replace(client.LastName, "'", "''") & "' AND cln_dob='" & CStr(client.DOB) & "' AND cln_gender='" & Replace(client.Gender, "'", "''") & "'")
@@ -351,6 +353,7 @@ Public Class AllscriptsFileProcessor
                     ProcessedClientPKs(client.PK) = newTranslatorClientPK 'This is the list of validated pks for each pk from the file
                 End If
             Catch ex As Exception
+                WriteEvent("Error matching client " & client.PK & ": " & ex.Message)
             End Try
         Next
 
@@ -408,7 +411,7 @@ Public Class AllscriptsFileProcessor
                 Try
                     parser.SetValue(parsedArray, csvObject)
                 Catch ex As Exception
-                    WriteEvent("Error Setting value: " & ex.Message & " [property=" & parser.PropertyName & ",pos#=" & parser.ElementArrayPosition & ",val=" & parsedArray(parser.ElementArrayPosition) & "]")
+                    WriteEvent("Error Setting value: " & ex.Message & " [property=" & parser.PropertyName & ",pos#=" & parser.ElementArrayPosition & ",val=" & If(parser.ElementArrayPosition >= 0 AndAlso parser.ElementArrayPosition < parsedArray.Length, parsedArray(parser.ElementArrayPosition), "") & "]")
                     ' Rethrown so the caller discards the whole row.
                     Throw ex
                 End Try
@@ -431,7 +434,7 @@ Public Class AllscriptsFileProcessor
     Public Function AnyFieldsAreConfigured(ByVal csvObject As CSV_RecordType) As Boolean
 
         For Each parser As CSVDataNibbler In mCSM.GetParsers
-            If parser.ElementArrayPosition > -1 Then
+            If parser.ElementArrayPosition > -1 AndAlso parser.TableName.ToUpper = csvObject.TableName.ToUpper Then
                 Return True
             End If
         Next

@@ -56,8 +56,9 @@ Public Class CSVMergeDataNibbler
                 csvObject.AddValueGeneric(PropertyName, sVal, DataType)
             End If
         Else
-            ' This is reached only when every merged position was empty or NULL.
-            If UserRequired = True Then
+            ' This is reached only when every merged position was empty or NULL. As in the base
+            ' SetValue, the mapping or the record's own RequiredProperties may require the field.
+            If UserRequired OrElse csvObject.RequiredProperties.Contains(PropertyName) Then
                 Throw New Exception("User required value is NULL.")
             End If
         End If

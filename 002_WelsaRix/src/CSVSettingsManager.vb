@@ -42,7 +42,8 @@ Public Class CSVSettingsManager
         Dim retROIFilterer As CSVROIFilterer = Nothing
         For Each pRow As DataRow In Me.CSVSpecDS.Tables(0).Rows
             If jHelperMethods.nzStr(pRow.Item("TableName"), "", False).ToUpper <> SETTING_TABLE_NAME.ToUpper Then
-                If jHelperMethods.nzStr(pRow.Item("ROIValue"), "", False) <> "" Then
+                ' Spec files built by CreateNewCSVSpec have no ROIValue column.
+                If pRow.Table.Columns.Contains("ROIValue") AndAlso jHelperMethods.nzStr(pRow.Item("ROIValue"), "", False) <> "" Then
                     Dim roiRepFilepath As String = IO.Path.Combine(ConfigManager.SourceFolder, ConfigManager.GetConfigValue("ROIReportName", ""))
                     If Not IO.File.Exists(roiRepFilepath) Then
                         Throw New Exception("Could not find ROI Report file " & roiRepFilepath)

@@ -41,12 +41,11 @@ Public Class CSVSplitDataNibbler
     End Property
     Public Overrides Sub SetValue(parsedArray As Array, ByVal csvObject As CSV_RecordType)
 
-        ' The same delimiter splits both the field list and the value, and only its first
-        ' character is used.
-        Dim mFields() As String = SplitFields.Split(CType(Delimiter, Char))
+        ' The same delimiter, all of its characters, splits both the field list and the value.
+        Dim mFields() As String = SplitFields.Split(New String() {Delimiter}, StringSplitOptions.None)
         Dim tmpVal As String = CStr(GetValue(parsedArray))
         If tmpVal <> "" AndAlso tmpVal.ToUpper <> "NULL" Then
-            Dim tmpSplit() As String = tmpVal.Split(CType(Delimiter, Char))
+            Dim tmpSplit() As String = tmpVal.Split(New String() {Delimiter}, StringSplitOptions.None)
             ' Parts beyond the field list are dropped, and fields without a part stay unset. E.g.
             ' "Jane,Doe,X" with "First,Last" sets First="Jane" and Last="Doe".
             For I As Integer = 0 To tmpSplit.Length - 1
@@ -60,7 +59,7 @@ Public Class CSVSplitDataNibbler
                 End If
             Next
         Else
-            If UserRequired = True Then
+            If UserRequired OrElse csvObject.RequiredProperties.Contains(PropertyName) Then
                 Throw New Exception("User required value is NULL.")
             End If
         End If

@@ -15,6 +15,14 @@ Public Class ManualImportDashboard
 
     End Sub
 
+    ''' <summary>
+    ''' The shared events would otherwise keep the closed form and write to its disposed list.
+    ''' </summary>
+    Private Sub ManualImportDashboard_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler FileProcessor.SendMessage, AddressOf WriteEvent
+        RemoveHandler TDI_AccessDBManager.SendMessage, AddressOf WriteEvent
+    End Sub
+
 #Region " Properties "
 
     Public ReadOnly Property RootDirectory() As String

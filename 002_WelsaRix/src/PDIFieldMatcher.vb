@@ -28,8 +28,12 @@ Public Class PDIFieldMatcher
         ListView1.ListViewItemSorter = mComparer
 
         ' SourceFieldSelected is a shared event, so it keeps a reference to this form until
-        ' RemoveHandler runs. In this class that happens only in lnkEsc_LinkClicked.
+        ' RemoveHandler runs, which it does when the form closes, however it is closed.
         AddHandler SourceFieldSelector.SourceFieldSelected, AddressOf AddRemoveSourceField
+    End Sub
+
+    Private Sub PDIFieldMatcher_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler SourceFieldSelector.SourceFieldSelected, AddressOf AddRemoveSourceField
     End Sub
 
     Public Property PDIFieldMatchDetail() As CSVSetting
@@ -140,6 +144,8 @@ Public Class PDIFieldMatcher
                     End If
 
                     selectValue(PDIFieldMatchDetail.TableName, PDIFieldMatchDetail.ElementName)
+                    ' A field hidden by the filter is not selected, so Tag is taken from the setting.
+                    If IsNothing(txtDefaultValue.Tag) Then txtDefaultValue.Tag = New ListViewItem(New String() {PDIFieldMatchDetail.TableName, PDIFieldMatchDetail.ElementName, PDIFieldMatchDetail.DataType, PDIFieldMatchDetail.MaxLength})
                     ListView1.Focus()
                 ElseIf PDIFieldMatchDetail.MergeValue <> "" Then
                     'Populate merge values.  Select line associated with this item
@@ -307,9 +313,9 @@ Public Class PDIFieldMatcher
                     Dim fieldText As String = ListView1.SelectedItems(0).SubItems(1).Text
                     Dim lvi As ListViewItem = ListView1.SelectedItems(0)
 
-                    ' This toggles a field. If its name appears anywhere in the text it is
+                    ' This toggles a field. If it is one of the delimited fields in the text it is
                     ' removed, otherwise it is added.
-                    If txtDefaultValue.Text.Contains(fieldText) Then
+                    If (Delimiter & txtDefaultValue.Text & Delimiter).Contains(Delimiter & fieldText & Delimiter) Then
                         RemoveFieldFromTextbox(fieldText)
                     Else
                         AddFieldToTextbox(fieldText, lvi)
@@ -347,6 +353,7 @@ Public Class PDIFieldMatcher
             ' in screen coordinates.
             selector.Location = New Point(Me.Location.X + Me.Button1.Left, Me.Location.Y + Me.lnkEditFields.Top)
             selector.ShowDialog()
+            selector.Dispose()
         Catch ex As Exception
             MessageBox.Show("Error opening Edit form " & ex.Message)
         End Try
@@ -441,9 +448,8 @@ Public Class PDIFieldMatcher
             txtDefaultValue.Tag = Nothing
         Else
             Dim txt As String = ""
-            ' CChar keeps only the first character of the delimiter, so a delimiter of several
-            ' characters is split on its first character.
-            For Each itm As String In txtDefaultValue.Text.Split(CChar(Delimiter))
+            ' The text is split on the whole delimiter, which may have several characters.
+            For Each itm As String In txtDefaultValue.Text.Split(New String() {Delimiter}, StringSplitOptions.None)
                 If itm.Trim <> fieldText Then
                     If txt = "" Then
                         txt = itm.Trim
@@ -617,6 +623,8 @@ Public Class PDIFieldMatcher
                 dataType = "Integer"
             Case "3"
                 dataType = "Long"
+            Case "4"
+                dataType = "Single"
         End Select
 
         Dim tableName As String = row.Item("TABLE_NAME").ToString

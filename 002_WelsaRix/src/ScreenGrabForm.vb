@@ -18,6 +18,8 @@ Public Class ScreenGrabForm
                     g.CopyFromScreen(New Point(Me.Location.X + 2, Me.Location.Y + 22), New Point(0, 0), Me.Size)
                 End If
                 screenGrb.Save(System.IO.Path.Combine(imageSaveFolder, "screenGrab_" & CStr(NextScreenGrabNumber(imageSaveFolder)) & ".jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
+                g.Dispose()
+                screenGrb.Dispose()
             End If
         End If
     End Sub
@@ -131,7 +133,7 @@ Public Class ScreenGrabForm
             For Each ctrl As Control In panelStateHolder.DisabledControls
                 ctrl.Enabled = True
             Next
-            Me.Controls.Remove(panelStateHolder.ShadowPanel)
+            p.Parent.Controls.Remove(panelStateHolder.ShadowPanel)
             panelStateHolder = Nothing
         End If
         p.Visible = False

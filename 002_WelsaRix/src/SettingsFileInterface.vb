@@ -22,6 +22,10 @@ Public Class SettingsFileInterface
     Private inhibitAutoCheck As Boolean
     Private mLastFilter As String = ""
     Private mSourceFileItems As List(Of ListViewItem) = Nothing
+    ''' <summary>
+    ''' Set while the list holds only part of the spec, so closing does not save it over the file.
+    ''' </summary>
+    Private mElementsLoadFailed As Boolean = False
     Friend WithEvents bgworker As New System.ComponentModel.BackgroundWorker
     Private busyWindow As jBusyWindow
 
@@ -107,8 +111,9 @@ Public Class SettingsFileInterface
 
     Private Sub SettingsFileInterface_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            ' Settings are saved on every close; an error is shown, but the close goes ahead.
-            If Not IsNothing(mCSM) Then
+            ' Settings are saved on every close, unless the sample file failed to load; an error is
+            ' shown, but the close goes ahead.
+            If Not IsNothing(mCSM) AndAlso Not mElementsLoadFailed Then
                 mCSM.CSVSpecDS = settingsDataSet()
                 mCSM.SaveConfig()
             End If
@@ -192,6 +197,7 @@ Public Class SettingsFileInterface
         ListView1.Items.Clear()
 
         Try
+            mElementsLoadFailed = False
             Dim dt As DataTable = mCSM.CSVSpecDS.Tables(0)
 
             ' Keeps only mapping rows. Settings rows and rows marked unmapped with "-1" are
@@ -261,6 +267,7 @@ Public Class SettingsFileInterface
             Next
 
         Catch ex As Exception
+            mElementsLoadFailed = True
             MsgBox("Error loading elements: " & ex.Message)
         Finally
             fs.Flush()
@@ -404,12 +411,13 @@ Public Class SettingsFileInterface
     End Sub
 
     ''' <summary>
-    ''' If HandleExcelFile throws, mParsedFiles is left as it was and the message is shown here.
+    ''' If HandleExcelFile throws, mParsedFiles is cleared and the message is shown here.
     ''' </summary>
     Private Sub bgworker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgworker.DoWork
         Try
             mParsedFiles = mainFileProcessor.instance.HandleExcelFile(CStr(e.Argument))
         Catch ex As Exception
+            mParsedFiles = Nothing
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Error parsing file")
         End Try
     End Sub

@@ -227,6 +227,8 @@ Public Class SettingsManager
                     contextMenu.Items.Add(AddCSVSpecToolStripMenuItem)
                     contextMenu.Items.Add(DeleteDataSourceMenuItem)
                 End If
+                ' The menu it replaces holds no items any more and is let go of.
+                If Not IsNothing(TheNode.ContextMenuStrip) Then TheNode.ContextMenuStrip.Dispose()
                 TheNode.ContextMenuStrip = contextMenu
             End If
         End If

@@ -100,6 +100,7 @@ Public Class TDI_AccessDBManager
 
 		' If Update throws, this line is never reached and nothing is logged.
 		jEventLogger.LogEvent(tblName & ": Added " & fieldsAddedCount & "/" & recs.RecordCount & " records")
+		Return fieldsAddedCount
 
 	End Function
 
@@ -252,7 +253,8 @@ Public Class TDI_AccessDBManager
 		ElseIf value.ToString() = "" Then
 			Return DBNull.Value
 		Else
-			Return value.ToString()
+			' The value keeps its type, so the column converts it without a round trip through text.
+			Return value
 		End If
 	End Function
 
@@ -381,7 +383,7 @@ Public Class TDI_AccessDBManager
 
 	Private Sub AddColumnToTable(ByVal tableName As String, ByVal columnName As String, ByVal datatype As String)
 		Dim cnn As OleDbConnection
-		Dim cmdText As String = "ALTER TABLE " & tableName & " ADD " & columnName & " " & datatype
+		Dim cmdText As String = "ALTER TABLE " & tableName & " ADD [" & columnName & "] " & datatype
 		Try
 			cnn = New OleDbConnection(ConnectionString())
 			cnn.Open()

@@ -667,8 +667,8 @@ End Class
 			Case CSVDataNibbler.DataType_.Date_
 				mFieldList.Add(pFieldName, jHelperMethods.nzDate(pVal))
 			Case CSVDataNibbler.DataType_.Boolean_
-				' A blank Boolean becomes False, which ValueorNull passes through as "False"
-				' rather than DBNull.
+				' A blank Boolean becomes False, which ValueorNull passes through rather than
+				' turning into DBNull.
 				mFieldList.Add(pFieldName, jHelperMethods.nzBool(pVal, False))
 			Case Else
 

@@ -185,8 +185,9 @@ Public Class jEmailSetupView
     Public Function RecipientString() As String
         RecipientString = ""
 
-        If Not IsNothing(mRecipientList) Then
-            For Each email As String In mRecipientList
+        ' Setup gives the recipients now in the list view.
+        If Not IsNothing(Setup.RecipientList) Then
+            For Each email As String In Setup.RecipientList
                 If RecipientString <> "" Then
                     RecipientString += ","
                 End If

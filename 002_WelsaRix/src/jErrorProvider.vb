@@ -29,9 +29,10 @@ Public Class jErrorProvider
     End Sub
 
     Public Sub SetWarning(ByVal control As System.Windows.Forms.Control, ByVal value As String)
-        ' The icon file is read relative to the current directory on every call; the constructor
-        ' throws if it cannot be found there.
-        Me.Icon = New Icon("CW021.ICO")
+        ' The icon file is read relative to the current directory on the first call and kept; the
+        ' constructor throws if it cannot be found there.
+        If IsNothing(mWarningIcon) Then mWarningIcon = New Icon("CW021.ICO")
+        Me.Icon = mWarningIcon
         Me.BlinkStyle = ErrorBlinkStyle.NeverBlink
         Me.SetIconAlignment(control, ErrorIconAlignment.MiddleRight)
         MyBase.SetError(control, value)

@@ -67,10 +67,11 @@ Public Class jErrorProviderManager
 
 
         SyncLock mErrorControls
-            ' A control that is already tracked is left alone, even when the message changes. This
-            ' keeps the first recorded width as the original and stops repeated calls from
-            ' shrinking it again.
+            ' A control that is already tracked keeps the first recorded width as the original, so
+            ' repeated calls do not shrink it again; only the message changes, replacing any error.
             If mErrorControls.ContainsKey(control) Then
+                mErrorProvider.SetError(control, "")
+                mWarningProvider.SetWarning(control, value)
                 Return
             End If
 
@@ -105,7 +106,10 @@ Public Class jErrorProviderManager
 
         SyncLock mErrorControls
 
+            ' As in SetWarning: the width stays, and the message replaces any warning.
             If mErrorControls.ContainsKey(control) Then
+                mWarningProvider.SetWarning(control, "")
+                mErrorProvider.SetError(control, value)
                 Return
             End If
 

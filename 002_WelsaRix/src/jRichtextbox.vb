@@ -172,10 +172,11 @@ Public Class jRichTextbox
             If mloading = True Then Exit Sub
 
             ' mPreviousText records the last state, so swapping the placeholder in and out does
-            ' not by itself raise the outward TextChanged.
-            If TextBox1.Text = mDefaultText Then
+            ' not by itself raise the outward TextChanged; replacing real text with it does. With
+            ' no placeholder set, an empty box takes the empty branch below.
+            If TextBox1.Text = mDefaultText AndAlso TextBox1.Text <> "" Then
 
-                If mPreviousText <> "" AndAlso mDefaultText.Contains(mPreviousText) Then
+                If mPreviousText <> "" AndAlso mPreviousText <> mDefaultText Then
                     mPreviousText = mDefaultText
                     RaiseEvent TextChanged(sender, e)
 

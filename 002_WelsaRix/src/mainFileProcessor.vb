@@ -83,7 +83,8 @@ Public Class mainFileProcessor
 
     ''' <summary>
     ''' Converts each .xls or .xlsx file except the settings file and files the source by result.
-    ''' The extension check is case-sensitive.
+    ''' The extension check ignores case. A workbook that fails to convert is logged and filed as
+    ''' an error, and the other workbooks are still converted.
     ''' </summary>
     Private Sub splitAnyExcelFiles(ByVal pToDoDirectory As String)
 
@@ -92,8 +93,13 @@ Public Class mainFileProcessor
             If Path.GetFileName(pFileName) <> ConfigManager.SettingsFileName() Then
 
 
-                If Path.GetExtension(pFileName) = ".xls" OrElse Path.GetExtension(pFileName) = ".xlsx" Then
-                    Dim result As Boolean = Not IsNothing(HandleExcelFile(pFileName))
+                If Path.GetExtension(pFileName).ToLower = ".xls" OrElse Path.GetExtension(pFileName).ToLower = ".xlsx" Then
+                    Dim result As Boolean = False
+                    Try
+                        result = Not IsNothing(HandleExcelFile(pFileName))
+                    Catch ex As Exception
+                        LogEvent(ex.Message)
+                    End Try
 
                     MoveFile(pFileName, Path.Combine(IIf(result, ConfigManager.CompletedSuccessDirectory, ConfigManager.CompletedErrorsDirectory), Path.GetFileName(pFileName)))
                 End If
@@ -122,7 +128,7 @@ Public Class mainFileProcessor
     ''' </summary>
     Private Function ProcessFile(ByVal fileToProcess As String, ByVal sourceFolder As String) As Boolean
         Try
-            If Path.GetExtension(fileToProcess) = ".xls" OrElse Path.GetExtension(fileToProcess) = ".xlsx" Then
+            If Path.GetExtension(fileToProcess).ToLower = ".xls" OrElse Path.GetExtension(fileToProcess).ToLower = ".xlsx" Then
                 Return Not IsNothing(HandleExcelFile(fileToProcess))
 
             Else

@@ -26,11 +26,11 @@ Public Class DorvaVan
         Try
             Dim connectionString As String = ""
 
-            ' The extension check is case-sensitive, so ".XLS" falls through to the
+            ' The extension check ignores case; any other extension falls through to the
             ' unknown-extension error.
-            If System.IO.Path.GetExtension(fileToProcess) = ".xls" Then
+            If System.IO.Path.GetExtension(fileToProcess).ToLower = ".xls" Then
                 connectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & fileToProcess & ";Extended Properties=""Excel 8.0;HDR=Yes;"""
-            ElseIf System.IO.Path.GetExtension(fileToProcess) = ".xlsx" Then
+            ElseIf System.IO.Path.GetExtension(fileToProcess).ToLower = ".xlsx" Then
                 connectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & fileToProcess & ";Extended Properties=Excel 12.0;"
             End If
 
@@ -119,12 +119,12 @@ Public Class DorvaVan
             End If
 
             ' The merge key is patient, DOB, sex, plan and fill date. Any difference flushes the
-            ' current group.
+            ' current group. The cells are compared as text, so blank cells on both rows match.
             If row.Item("PATIENT") = tempRow.Item("PATIENT") AndAlso _
                row.Item("DOB") = tempRow.Item("DOB") AndAlso _
-               row.Item("SEX") = tempRow.Item("SEX") AndAlso _
-               row.Item("PLAN") = tempRow.Item("PLAN") AndAlso _
-               row.Item("FILL DATE") = tempRow.Item("FILL DATE") Then
+               row.Item("SEX").ToString = tempRow.Item("SEX").ToString AndAlso _
+               row.Item("PLAN").ToString = tempRow.Item("PLAN").ToString AndAlso _
+               row.Item("FILL DATE").ToString = tempRow.Item("FILL DATE").ToString Then
 
                 'Combine these records
                 tempRow.Item("COPAY") = nzDbl(tempRow.Item("COPAY"), 0) + nzDbl(row.Item("COPAY"), 0)
@@ -199,8 +199,8 @@ Public Class DorvaVan
                     tempStringBuilder.Append(",")
                 End If
 
-                ' A literal "NULL" becomes empty, and a value containing a comma is wrapped in
-                ' quotes.
+                ' A literal "NULL" becomes empty, and a value containing a comma, a quote or a
+                ' line break is wrapped in quotes.
                 tempStringBuilder.Append(SafeString(dr.Item(column).ToString))
             End If
 
@@ -226,11 +226,7 @@ Public Class DorvaVan
             If column.ToUpper = "PATIENT" Then
                 headerBuilder.Append("LASTNAME,FIRSTNAME,")
             Else
-                If column.Contains(",") Then
-                    headerBuilder.Append("""" & column & """" & ",")
-                Else
-                    headerBuilder.Append(column & ",")
-                End If
+                headerBuilder.Append(CSVField(column) & ",")
             End If
         Next
 
@@ -319,11 +315,7 @@ Public Class DorvaVan
             Return ""
         End If
 
-        If pOriginalValue.Contains(",") Then
-            Return """" & pOriginalValue & """"
-        Else
-            Return pOriginalValue
-        End If
+        Return CSVField(pOriginalValue)
     End Function
 
     ''' <summary>

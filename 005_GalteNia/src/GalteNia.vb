@@ -13,13 +13,13 @@ Public Class GalteNia
         'open Excel file
         Dim _conn As New OleDbConnection
         Dim _strConn As String = ""
-        ' The extension match is case-sensitive, so only lowercase ".xls" and ".xlsx" get a
-        ' connection string. Anything else throws below.
-        If System.IO.Path.GetExtension(fileToProcess) = ".xls" Then
+        ' The extension match ignores case, so only ".xls" and ".xlsx" get a connection string.
+        ' Anything else throws below.
+        If System.IO.Path.GetExtension(fileToProcess).ToLower = ".xls" Then
             _strConn = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                        "Data Source=" & fileToProcess & ";" & _
                        "Extended Properties=""Excel 8.0;HDR=Yes;"""
-        ElseIf System.IO.Path.GetExtension(fileToProcess) = ".xlsx" Then
+        ElseIf System.IO.Path.GetExtension(fileToProcess).ToLower = ".xlsx" Then
             _strConn = "Provider=Microsoft.ACE.OLEDB.12.0;" & _
                        "Data Source=" & fileToProcess & ";" & _
                        "Extended Properties=Excel 12.0;"
@@ -121,13 +121,11 @@ Public Class GalteNia
     '----------------------------------------------------------------------------------------------------
     Private Function SafeString(ByVal pOriginalValue As String) As String
         ' Treats the literal text "NULL", in any letter case, as an empty field. Values containing
-        ' a comma are wrapped in double quotes so they stay one CSV field.
+        ' a comma, a quote or a line break are quoted so they stay one CSV field.
         If pOriginalValue.ToUpper = "NULL" Then
             Return ""
-        ElseIf pOriginalValue.Contains(",") Then
-            Return """" & pOriginalValue & """"
         Else
-            Return pOriginalValue
+            Return CSVField(pOriginalValue)
         End If
     End Function
     '----------------------------------------------------------------------------------------------------
@@ -150,11 +148,7 @@ Public Class GalteNia
         Dim sb As New StringBuilder
         Dim _val As String
         For Each _val In pHeaderColumns
-            If _val.Contains(",") Then
-                sb.Append("""" & _val & """,")
-            Else
-                sb.Append(_val & ",")
-            End If
+            sb.Append(CSVField(_val) & ",")
         Next
         ' Turns the trailing comma into the line break that ends the header row. An empty column
         ' list would give a start index of -1 and throw, so the list must have at least one entry.

@@ -7,7 +7,7 @@ Namespace Global.System.Data.OleDb
     Friend Class OleDbCommand
 
         Private Shared ReadOnly mSelectPattern As New Regex("^\s*select\s+(?<what>\*|count\(\*\)\s+as\s+(?<count>\w+))\s+from\s+\[?(?<table>[^\]]+?)\]?\s*;?\s*$", RegexOptions.IgnoreCase)
-        Private Shared ReadOnly mAlterPattern As New Regex("^\s*alter\s+table\s+\[?(?<table>\w+)\]?\s+add\s+(column\s+)?\[?(?<column>\w+)\]?\s+(?<type>\w+)(\((?<size>\d+)\))?\s*$", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly mAlterPattern As New Regex("^\s*alter\s+table\s+\[?(?<table>\w+)\]?\s+add\s+(column\s+)?(\[(?<column>[^\]]+)\]|(?<column>\w+))\s+(?<type>\w+)(\((?<size>\d+)\))?\s*$", RegexOptions.IgnoreCase)
         Private Shared ReadOnly mCreatePattern As New Regex("^\s*create\s+table\s+\[?(?<table>\w+)\]?\s*\(\s*\[?(?<column>\w+)\]?\s+(?<type>\w+)(\((?<size>\d+)\))?(\s+constraint\s+\[?\w+\]?)?\s+primary\s+key\s*\)\s*$", RegexOptions.IgnoreCase)
 
         Public Property CommandText As String
