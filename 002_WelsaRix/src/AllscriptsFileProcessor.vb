@@ -268,7 +268,7 @@ Public Class AllscriptsFileProcessor
                     Dim dbManager As TDI_AccessDBManager
                     If System.IO.File.Exists(mDestinationFilePath) Then
                         fileSuffix += 1
-                        Dim newDestinationFilePath As String = System.IO.Path.ChangeExtension(mDestinationFilePath, Nothing) & "_" & fileSuffix & System.IO.Path.GetExtension(mDestinationFilePath)
+                        Dim newDestinationFilePath As String = NumberedDestinationFilePath(fileSuffix)
                         dbManager = New TDI_AccessDBManager(newDestinationFilePath)
                     Else
                         dbManager = New TDI_AccessDBManager(mDestinationFilePath)
@@ -301,7 +301,7 @@ Public Class AllscriptsFileProcessor
                     dbManager = New TDI_AccessDBManager(mDestinationFilePath)
                 Else
                     fileSuffix += 1
-                    Dim newDestinationFilePath As String = System.IO.Path.ChangeExtension(mDestinationFilePath, Nothing) & "_" & fileSuffix & System.IO.Path.GetExtension(mDestinationFilePath)
+                    Dim newDestinationFilePath As String = NumberedDestinationFilePath(fileSuffix)
                     dbManager = New TDI_AccessDBManager(newDestinationFilePath)
                     dbManager.SetupTemplateFile("")
                 End If
@@ -364,6 +364,14 @@ Public Class AllscriptsFileProcessor
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' The destination path with a number before its extension, whatever its case: out.MDB with 2
+    ''' gives out_2.MDB.
+    ''' </summary>
+    Private Function NumberedDestinationFilePath(ByVal pSuffix As Integer) As String
+        Return System.IO.Path.ChangeExtension(mDestinationFilePath, Nothing) & "_" & pSuffix & System.IO.Path.GetExtension(mDestinationFilePath)
+    End Function
 
     ''' <summary>
     ''' The next PK is the table's row count plus one, e.g. 12 rows gives 13. It is based on the

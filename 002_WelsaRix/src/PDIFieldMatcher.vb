@@ -449,7 +449,7 @@ Public Class PDIFieldMatcher
         Else
             Dim txt As String = ""
             ' The text is split on the whole delimiter, which may have several characters.
-            For Each itm As String In txtDefaultValue.Text.Split(New String() {Delimiter}, StringSplitOptions.None)
+            For Each itm As String In jHelperMethods.Split(txtDefaultValue.Text, Delimiter)
                 If itm.Trim <> fieldText Then
                     If txt = "" Then
                         txt = itm.Trim
