@@ -11,7 +11,7 @@ Public Class StandardExcelToCSVConversionManager
         Dim dbConn As New OleDbConnection
         Dim dbConnString As String = ""
 
-        Dim theDataSheet As DataTable
+        Dim sheetSchema As DataTable
 
         ' The extension test ignores case. Any other extension reaches the unknown-extension
         ' exception, which is thrown outside the Try and so is not rewrapped.
@@ -32,10 +32,10 @@ Public Class StandardExcelToCSVConversionManager
             dbConn.ConnectionString = dbConnString
             dbConn.Open()
 
-            theDataSheet = Nothing
+            sheetSchema = Nothing
             Try
-                theDataSheet = dbConn.GetOleDbSchemaTable(Data.OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-                If IsNothing(theDataSheet) OrElse theDataSheet.Rows.Count = 0 Then Throw New Exception("No schema data")
+                sheetSchema = dbConn.GetOleDbSchemaTable(Data.OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+                If IsNothing(sheetSchema) OrElse sheetSchema.Rows.Count = 0 Then Throw New Exception("No schema data")
 
             Catch ex As Exception
                 Throw New Exception("Error getting schema information from Excel file:" & ex.Message)
@@ -45,7 +45,7 @@ Public Class StandardExcelToCSVConversionManager
 
             ' Only the first table listed in the schema is converted, so the returned list always
             ' holds one file.
-            Dim sheetName As String = theDataSheet.Rows(0)("Table_Name").ToString
+            Dim sheetName As String = sheetSchema.Rows(0)("Table_Name").ToString
             Dim query As String = "select * from [" & sheetName & "]"
 
             Dim oneCommand = New OleDbCommand(query, dbConn)

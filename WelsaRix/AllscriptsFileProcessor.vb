@@ -109,7 +109,7 @@ Public Class AllscriptsFileProcessor
             System.IO.File.Delete(mDestinationFilePath) 'When refresh existing file approach is used, it's simply deleted and recreated
         End If
 
-        Dim mMaxFileSize As Integer = GetMaxFileSize()
+        Dim maxFileSize As Integer = GetMaxFileSize()
         Dim numrecs As Integer = 0
         Dim fileSuffix As Integer = 1
         Using textParser As New Microsoft.VisualBasic.FileIO.TextFieldParser(mSourceFilePath)
@@ -264,7 +264,7 @@ Public Class AllscriptsFileProcessor
                 ' When the batch reaches MaxFileSize, it is written out. The first batch goes to
                 ' the destination path if absent; later ones get a suffix starting at 2, e.g.
                 ' out.mdb becomes out_2.mdb.
-                If numrecs >= mMaxFileSize AndAlso ConfigManager.nzBool(ConfigManager.GetConfigValue("SingleOutputFile", "")) = False Then 'file size has been reached - create a new dbManager
+                If numrecs >= maxFileSize AndAlso ConfigManager.nzBool(ConfigManager.GetConfigValue("SingleOutputFile", "")) = False Then 'file size has been reached - create a new dbManager
                     Dim dbManager As TDI_AccessDBManager
                     If System.IO.File.Exists(mDestinationFilePath) Then
                         fileSuffix += 1
@@ -297,7 +297,7 @@ Public Class AllscriptsFileProcessor
                 dbManager = New TDI_AccessDBManager(mDestinationFilePath)
                 dbManager.SetupTemplateFile("")
             Else
-                If ConfigManager.nzBool(ConfigManager.GetConfigValue("SingleOutputFile", "")) OrElse mMaxFileSize = Integer.MaxValue Then
+                If ConfigManager.nzBool(ConfigManager.GetConfigValue("SingleOutputFile", "")) OrElse maxFileSize = Integer.MaxValue Then
                     dbManager = New TDI_AccessDBManager(mDestinationFilePath)
                 Else
                     fileSuffix += 1

@@ -5,11 +5,11 @@ Public Class CSVROIFilterer
     Inherits CSVDataNibbler
     Public ROIReportField As String = ""
     Private mROIList As DataTable = Nothing
-    Public Sub New(pROIReoportField As String, ByVal pElementArrayPosition As Integer, pROIList As DataTable)
+    Public Sub New(pROIReportField As String, ByVal pElementArrayPosition As Integer, pROIList As DataTable)
         ' The filterer is not bound to any target table or property. It has no length limit and is
         ' never required.
         MyBase.New("NA", "NA", "String", pElementArrayPosition, -1, False)
-        ROIReportField = pROIReoportField
+        ROIReportField = pROIReportField
         mROIList = pROIList
 
     End Sub

@@ -42,19 +42,19 @@ Public Class CSVSplitDataNibbler
     Public Overrides Sub SetValue(parsedArray As Array, ByVal csvObject As CSV_RecordType)
 
         ' The same delimiter, all of its characters, splits both the field list and the value.
-        Dim mFields() As String = SplitFields.Split(New String() {Delimiter}, StringSplitOptions.None)
+        Dim fields() As String = SplitFields.Split(New String() {Delimiter}, StringSplitOptions.None)
         Dim tmpVal As String = CStr(GetValue(parsedArray))
         If tmpVal <> "" AndAlso tmpVal.ToUpper <> "NULL" Then
             Dim tmpSplit() As String = tmpVal.Split(New String() {Delimiter}, StringSplitOptions.None)
             ' Parts beyond the field list are dropped, and fields without a part stay unset. E.g.
             ' "Jane,Doe,X" with "First,Last" sets First="Jane" and Last="Doe".
             For I As Integer = 0 To tmpSplit.Length - 1
-                If I < mFields.Length Then
-                    Dim mField As String = mFields(I).Trim
-                    If ObjectHasProperty(csvObject, mField) Then
-                        CallByName(csvObject, mField, CallType.Set, tmpSplit(I).Trim())
+                If I < fields.Length Then
+                    Dim field As String = fields(I).Trim
+                    If ObjectHasProperty(csvObject, field) Then
+                        CallByName(csvObject, field, CallType.Set, tmpSplit(I).Trim())
                     Else
-                        csvObject.AddValueGeneric(mField, tmpSplit(I).Trim, DataType)
+                        csvObject.AddValueGeneric(field, tmpSplit(I).Trim, DataType)
                     End If
                 End If
             Next

@@ -6,7 +6,7 @@
 	Inherits CSV_RecordType
 
 	Private mNDC As String = ""
-	Private mDugPaymentDate As DateTime = DateTime.MinValue
+	Private mDrugPaymentDate As DateTime = DateTime.MinValue
 	''' <summary>
 	''' Double.MinValue means "not supplied" for every numeric field of this record.
 	''' </summary>
@@ -55,10 +55,10 @@
 
 	Public Property DrugPaymentDate() As DateTime
 		Get
-			Return mDugPaymentDate
+			Return mDrugPaymentDate
 		End Get
 		Set(ByVal Value As DateTime)
-			mDugPaymentDate = Value
+			mDrugPaymentDate = Value
 		End Set
 	End Property
 

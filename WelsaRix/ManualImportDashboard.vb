@@ -61,7 +61,7 @@ Public Class ManualImportDashboard
 
     End Sub
 
-    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ManualImportDashboard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
 
             txtFilePath.Text = ConfigManager.GetConfigValue("DefaultFilePath", "")
@@ -72,7 +72,7 @@ Public Class ManualImportDashboard
         End Try
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFilePath.Click
+    Private Sub btnFilePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFilePath.Click
         Dim dlg As New OpenFileDialog()
 
         dlg.CheckFileExists = True
@@ -93,7 +93,7 @@ Public Class ManualImportDashboard
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateFile.Click
+    Private Sub btnCreateFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateFile.Click
 
         Try
 

@@ -165,7 +165,7 @@ Partial Class PDIFieldMatcher
         '
         Me.txtFilterText.BackColor = System.Drawing.SystemColors.Window
         Me.txtFilterText.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.txtFilterText.DefaulText = "Search"
+        Me.txtFilterText.DefaultText = "Search"
         Me.txtFilterText.Dock = System.Windows.Forms.DockStyle.Top
         Me.txtFilterText.Location = New System.Drawing.Point(0, 0)
         Me.txtFilterText.Name = "txtFilterText"

@@ -327,7 +327,7 @@ Public Class PDIFieldMatcher
         End Try
     End Sub
 
-    Private Sub JRichTextbox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFilterText.TextChanged
+    Private Sub txtFilterText_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFilterText.TextChanged
         Try
             loadAvailableList()
         Catch ex As Exception
@@ -635,12 +635,12 @@ Public Class PDIFieldMatcher
         ' Every space-separated word must appear, ignoring case, in at least one of table, column,
         ' type or length. Empty words from repeated spaces match everything.
         For Each fltr As String In txtFilterText.Text.Trim.Split(CChar(" "))
-            Dim filterTextFromFV As String = fltr.ToUpper.Trim
+            Dim filterWord As String = fltr.ToUpper.Trim
             If Not ( _
-                tableName.ToUpper.Contains(filterTextFromFV) _
-                OrElse columnName.ToUpper.Contains(filterTextFromFV) _
-                OrElse dataType.ToUpper.Contains(filterTextFromFV) _
-                OrElse maxLength.ToUpper.Contains(filterTextFromFV) _
+                tableName.ToUpper.Contains(filterWord) _
+                OrElse columnName.ToUpper.Contains(filterWord) _
+                OrElse dataType.ToUpper.Contains(filterWord) _
+                OrElse maxLength.ToUpper.Contains(filterWord) _
             ) Then Return False
         Next
         Return True

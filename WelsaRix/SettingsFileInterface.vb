@@ -202,7 +202,7 @@ Public Class SettingsFileInterface
 
             ' Keeps only mapping rows. Settings rows and rows marked unmapped with "-1" are
             ' skipped, and ElementPosition is compared as text.
-            Dim csvCheckBoxes() As DataRow = dt.Select("TableName <> 'csv_setting' AND ElementPosition <> '-1'")
+            Dim mappingRows() As DataRow = dt.Select("TableName <> 'csv_setting' AND ElementPosition <> '-1'")
 
             mSourceFileItems = New List(Of ListViewItem)
 
@@ -227,10 +227,10 @@ Public Class SettingsFileInterface
 
                     ' The first row whose position matches wins. Any other row with the same
                     ' position gets no list item and is dropped on the next save.
-                    For Each csb As DataRow In csvCheckBoxes
+                    For Each mappingRow As DataRow In mappingRows
                         Try
-                            If csb("ElementPosition").ToString = elementPosition.ToString Then
-                                cs = New CSVSetting(csb)
+                            If mappingRow("ElementPosition").ToString = elementPosition.ToString Then
+                                cs = New CSVSetting(mappingRow)
                                 dest = cs.PDITemplateFieldString
                                 Exit For
                             End If
@@ -255,9 +255,9 @@ Public Class SettingsFileInterface
 
             ' "NA" rows are constant-value mappings with no source column; they are appended after
             ' the column rows.
-            For Each csb As DataRow In csvCheckBoxes
-                If csb("ElementPosition").ToString.ToUpper = "NA" Then
-                    Dim cs As New CSVSetting(csb)
+            For Each mappingRow As DataRow In mappingRows
+                If mappingRow("ElementPosition").ToString.ToUpper = "NA" Then
+                    Dim cs As New CSVSetting(mappingRow)
 
                     Dim lvi As New ListViewItem(New String() {"", "NA", "NA", cs.PDITemplateFieldString})
                     lvi.Tag = cs

@@ -297,29 +297,29 @@ Public Class SettingsManager
 
         Me.SaveSettings()
 
-        Dim sysDiag As New ServiceController(SERVICE_NAME)
-        If sysDiag.Status <> ServiceProcess.ServiceControllerStatus.Running Then
+        Dim controller As New ServiceController(SERVICE_NAME)
+        If controller.Status <> ServiceProcess.ServiceControllerStatus.Running Then
             ' Start returns without waiting, so the status shown next may still read STOPPED while
             ' the service is starting.
-            sysDiag.Start()
+            controller.Start()
             MsgBox("WelsaRix successfully started")
         End If
     End Sub
 
     Public Sub StopService()
-        Dim sysDiag As New ServiceController(SERVICE_NAME)
-        If sysDiag.Status = ServiceProcess.ServiceControllerStatus.Stopped Then Exit Sub
-        sysDiag.Stop()
+        Dim controller As New ServiceController(SERVICE_NAME)
+        If controller.Status = ServiceProcess.ServiceControllerStatus.Stopped Then Exit Sub
+        controller.Stop()
         MsgBox("WelsaRix stopped")
 
     End Sub
 
     Public Sub UpdateServiceStatus()
         Try
-            Dim sysDiag As New ServiceController(SERVICE_NAME)
+            Dim controller As New ServiceController(SERVICE_NAME)
             ' Any state but Running, including pending states, shows as STOPPED. The settings
             ' panel is locked only while the service runs.
-            If sysDiag.Status = ServiceProcess.ServiceControllerStatus.Running Then
+            If controller.Status = ServiceProcess.ServiceControllerStatus.Running Then
                 Me.lblStatus.Text = "RUNNING"
                 Me.lblStatus.ForeColor = Drawing.Color.Green
                 Me.btnStartService.Enabled = False

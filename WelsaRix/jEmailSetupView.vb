@@ -59,7 +59,7 @@ Public Class jEmailSetupView
         End Set
     End Property
 
-    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub jEmailSetupView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not Me.DesignMode Then
             SetValues()
         End If

@@ -174,17 +174,17 @@ Public Class jHelperMethods
         ' numbers showing up at the beginning are gooooood.
 
         Dim maxLength As Integer = maxLabelLength - 5
-        Dim delta As String = "_" & System.Guid.NewGuid().ToString().Substring(0, 4)  'we have 4 bytes (to print) to work with, starting with the underscore.
-        Dim muchFun As String
+        Dim suffix As String = "_" & System.Guid.NewGuid().ToString().Substring(0, 4)  'we have 4 bytes (to print) to work with, starting with the underscore.
+        Dim newLabel As String
 
         If originalLabel.Length < maxLength Then
-            muchFun = originalLabel & delta
+            newLabel = originalLabel & suffix
         Else
-            muchFun = originalLabel.Substring(0, maxLength - 1)
-            muchFun = muchFun & delta
+            newLabel = originalLabel.Substring(0, maxLength - 1)
+            newLabel = newLabel & suffix
         End If
 
-        Return muchFun
+        Return newLabel
 
     End Function
 

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 
 ''' <summary>
-''' User control that shows DefaulText as a gray italic placeholder while empty, with an image on
+''' User control that shows DefaultText as a gray italic placeholder while empty, with an image on
 ''' the right that clears the text when clicked.
 ''' </summary>
 Public Class jRichTextbox
@@ -20,7 +20,7 @@ Public Class jRichTextbox
     Private mloading As Boolean = True
 
 
-    Property DefaulText() As String
+    Property DefaultText() As String
         Get
             Return mDefaultText
         End Get
@@ -50,7 +50,7 @@ Public Class jRichTextbox
         Set(ByVal value As String)
 
             If value = "" Then
-                TextBox1.Text = DefaulText
+                TextBox1.Text = DefaultText
 
 
             Else
@@ -113,7 +113,7 @@ Public Class jRichTextbox
     ''' Handles the control's Enter event. The placeholder is removed so typing starts in an empty
     ''' box; user text is left as is.
     ''' </summary>
-    Private Sub TextBox1_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Enter
+    Private Sub jRichTextbox_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Enter
         If TextBox1.Text = mDefaultText Then
 
             TextBox1.Text = ""
@@ -130,7 +130,7 @@ Public Class jRichTextbox
     ''' Handles KeyDown. Enter and Escape are suppressed for the text box, but the event is still
     ''' passed on through TextBoxKeyDown.
     ''' </summary>
-    Private Sub TextBox1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
+    Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
 
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
@@ -151,7 +151,7 @@ Public Class jRichTextbox
     ''' Handles the control's Leave event. An empty box gets the placeholder and gray italic style
     ''' back and loses the clear image.
     ''' </summary>
-    Private Sub TextBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
+    Private Sub jRichTextbox_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
 
         If TextBox1.Text = "" Then
             TextBox1.ForeColor = Color.Gray

@@ -149,14 +149,14 @@ Public Class mainFileProcessor
 
                 Dim destinationPath As String = Path.Combine(Me.DestinationFilePath(), destinationFileName)
                 Dim destinationFilePathMDB As String = Path.ChangeExtension(destinationPath, "mdb")
-                Dim mFileProcessor As FileProcessor = New AllscriptsFileProcessor(fileToProcess, destinationFilePathMDB, Path.GetFileName(sourceFolder))
+                Dim processor As FileProcessor = New AllscriptsFileProcessor(fileToProcess, destinationFilePathMDB, Path.GetFileName(sourceFolder))
 
                 If File.Exists(Me.DestinationFilePath) Then
                     File.Delete(Me.DestinationFilePath)
 
                 End If
                 LogEvent("Processing file: " + fileToProcess)
-                Return mFileProcessor.ProcessFile()
+                Return processor.ProcessFile()
 
             End If
         Catch ex As Exception
@@ -210,28 +210,28 @@ Public Class mainFileProcessor
                 End If
             End If
 
-            Dim mExcelToCSVConversionManager As ExcelToCSVConverter.ExcelToCSVConverter
+            Dim converter As ExcelToCSVConverter.ExcelToCSVConverter
 
             ' DLL names compare without regard to case, and each one maps to a fixed type name. A
             ' new converter needs its own Case; anything else throws.
             Select Case pExcelConverterDLLName.ToUpper
                 Case "AlsatixExcelToCSVConverter.dll".ToUpper
-                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AlsatixExcelToCSVConverter.dll")).CreateInstance("AlsatixExcelToCSVConverter.AlsatixExcelToCSVConverter"), ExcelToCSVConverter.ExcelToCSVConverter)
+                    converter = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AlsatixExcelToCSVConverter.dll")).CreateInstance("AlsatixExcelToCSVConverter.AlsatixExcelToCSVConverter"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case "ServicePointExcelToCSVConverter.dll".ToUpper
-                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ServicePointExcelToCSVConverter.dll")).CreateInstance("ServicePointExcelToCSVConverter.ServicePointExcelToCSVConverter"), ExcelToCSVConverter.ExcelToCSVConverter)
+                    converter = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ServicePointExcelToCSVConverter.dll")).CreateInstance("ServicePointExcelToCSVConverter.ServicePointExcelToCSVConverter"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case "WELRAVIK_ExcelToCSVConverter.dll".ToUpper
-                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELRAVIK_ExcelToCSVConverter.dll")).CreateInstance("WELRAVIK_ExcelToCSVConverter.WELRAVIK_ExcelToCSVConverter"), ExcelToCSVConverter.ExcelToCSVConverter)
+                    converter = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELRAVIK_ExcelToCSVConverter.dll")).CreateInstance("WELRAVIK_ExcelToCSVConverter.WELRAVIK_ExcelToCSVConverter"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case "StandardExcelToCSVConverter.dll".ToUpper
-                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandardExcelToCSVConverter.dll")).CreateInstance("StandardExcelToCSVConverter.StandardExcelToCSVConversionManager"), ExcelToCSVConverter.ExcelToCSVConverter)
+                    converter = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandardExcelToCSVConverter.dll")).CreateInstance("StandardExcelToCSVConverter.StandardExcelToCSVConversionManager"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case "DorvaVan.dll".ToUpper
-                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DorvaVan.dll")).CreateInstance("DorvaVan.DorvaVan"), ExcelToCSVConverter.ExcelToCSVConverter)
+                    converter = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DorvaVan.dll")).CreateInstance("DorvaVan.DorvaVan"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case "GalteNia.dll".ToUpper
-                    mExcelToCSVConversionManager = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GalteNia.dll")).CreateInstance("GalteNia.GalteNia"), ExcelToCSVConverter.ExcelToCSVConverter)
+                    converter = CType(Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GalteNia.dll")).CreateInstance("GalteNia.GalteNia"), ExcelToCSVConverter.ExcelToCSVConverter)
                 Case Else
                     Throw New Exception("Invalid ExcelToCSVConverter dll: " & pExcelConverterDLLName)
             End Select
 
-            Dim createdFiles As Generic.List(Of String) = mExcelToCSVConversionManager.CreateCSVFilesFromExcelFile(fileToProcess)
+            Dim createdFiles As Generic.List(Of String) = converter.CreateCSVFilesFromExcelFile(fileToProcess)
 
             LogEvent("Converted " & fileToProcess & " to CSV file.")
 
