@@ -209,7 +209,6 @@ Public Class GalteNia
     Private Function ValidNDCFromString(ByVal origStr As String) As String
         Dim strLeadingZero As String = ""
         Dim i As Int32
-        i = origStr.Length
         ' Pads with leading zeros to 11 characters, adding 11 minus the length, so "1234567890"
         ' becomes "01234567890". Input of 11 or more characters gets no zeros, and an empty value
         ' (including "NULL" after SafeString) becomes eleven zeros.
@@ -238,12 +237,6 @@ Public Class GalteNia
     Private Sub WriteEnrollmentFromLine(ByVal dr As DataRow, ByVal pFileName As String)
         Dim _currentEnrollment As String = "Disenrolled"
         Dim currentStartDate As DateTime = DateTime.MinValue
-        Dim currentStatusDesc As String = ""
-        Dim currentGroup As String = ""
-        Dim currentBegin As String = ""
-        Dim currentEnd As String = ""
-
-        Dim newEnrollment As String = ""
 
         ' A program counts as active only when its Group cell reads exactly "1". Any active
         ' program sets the status to "1" and offers its begin date as the enrollment date.

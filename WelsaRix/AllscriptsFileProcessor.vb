@@ -104,8 +104,7 @@ Public Class AllscriptsFileProcessor
 
         ' The destination file is deleted only when SingleOutputFile is false; in single-file mode
         ' new records go into the existing file.
-        Dim exists As Integer = If(System.IO.File.Exists(mDestinationFilePath) AndAlso ConfigManager.nzBool(ConfigManager.GetConfigValue("SingleOutputFile", "")) = False, 1, 0)
-        If exists Then
+        If System.IO.File.Exists(mDestinationFilePath) AndAlso ConfigManager.nzBool(ConfigManager.GetConfigValue("SingleOutputFile", "")) = False Then
             System.IO.File.Delete(mDestinationFilePath) 'When refresh existing file approach is used, it's simply deleted and recreated
         End If
 
@@ -415,7 +414,7 @@ Public Class AllscriptsFileProcessor
         For Each parser As CSVDataNibbler In mCSM.GetParsers
             ' Only parsers with a mapped column whose table matches the record's, ignoring case,
             ' are applied.
-            If jHelperMethods.nzInt(parser.ElementArrayPosition <> -1, Integer.MinValue) AndAlso parser.TableName.ToUpper = csvObject.TableName.ToUpper Then
+            If parser.ElementArrayPosition <> -1 AndAlso parser.TableName.ToUpper = csvObject.TableName.ToUpper Then
                 Try
                     parser.SetValue(parsedArray, csvObject)
                 Catch ex As Exception

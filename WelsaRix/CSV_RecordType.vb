@@ -75,7 +75,7 @@
 				mFieldList.Add(pFieldName, jHelperMethods.nzBool(pVal, False))
 			Case Else
 
-				DirectCast(mFieldList, Dictionary(Of String, Object)).Add(pFieldName, jHelperMethods.nzStr(pVal, "", False))
+				mFieldList.Add(pFieldName, jHelperMethods.nzStr(pVal, "", False))
 
 
 		End Select

@@ -55,16 +55,16 @@ Public Class PDIFieldMatcher
     Public Property FieldMatchType() As FieldMatchType_
         Get
             ' The combo items from LoadMatchTypeCombo are in the same order as FieldMatchType_, so
-            ' a selected index equals the enum value; the "- 1" on both sides cancels out. An
-            ' index of -1 (nothing selected) falls to Case Else and reads as Standard.
-            Select Case CInt(cmbMatchType.SelectedIndex - 1)
-                Case FieldMatchType_.Constant - 1
+            ' a selected index equals the enum value. An index of -1 (nothing selected) falls to
+            ' Case Else and reads as Standard.
+            Select Case cmbMatchType.SelectedIndex
+                Case FieldMatchType_.Constant
                     Return FieldMatchType_.Constant
-                Case FieldMatchType_.Merge - 1
+                Case FieldMatchType_.Merge
                     Return FieldMatchType_.Merge
-                Case FieldMatchType_.Split - 1
+                Case FieldMatchType_.Split
                     Return FieldMatchType_.Split
-                Case FieldMatchType_.ROIMatch - 1
+                Case FieldMatchType_.ROIMatch
                     Return FieldMatchType_.ROIMatch
                 Case Else
                     Return FieldMatchType_.Standard
@@ -74,14 +74,14 @@ Public Class PDIFieldMatcher
             ' Setting SelectedIndex raises cmbMatchType_SelectedIndexChanged, which redoes the
             ' visibility and layout for the new type. Choosing Standard there also clears
             ' txtDefaultValue.
-            Select Case CInt(value - 1)
-                Case FieldMatchType_.Constant - 1
+            Select Case value
+                Case FieldMatchType_.Constant
                     cmbMatchType.SelectedIndex = FieldMatchType_.Constant
-                Case FieldMatchType_.Merge - 1
+                Case FieldMatchType_.Merge
                     cmbMatchType.SelectedIndex = FieldMatchType_.Merge
-                Case FieldMatchType_.Split - 1
+                Case FieldMatchType_.Split
                     cmbMatchType.SelectedIndex = FieldMatchType_.Split
-                Case FieldMatchType_.ROIMatch - 1
+                Case FieldMatchType_.ROIMatch
                     cmbMatchType.SelectedIndex = FieldMatchType_.ROIMatch
                 Case Else
                     cmbMatchType.SelectedIndex = FieldMatchType_.Standard
@@ -186,7 +186,6 @@ Public Class PDIFieldMatcher
 
                         txtPosition.Text = mOriginalPosition
                         txtHeader.Text = mOriginalValue
-                        txtHeader.Text = mOriginalValue
                         txtFilterText.Enabled = True
                         ListView1.Enabled = True
                     Case FieldMatchType_.Constant
@@ -268,7 +267,6 @@ Public Class PDIFieldMatcher
 
     Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ListView1.ColumnClick
         Try
-            Dim test As Integer = e.Column
             ' Clicking the current sort column reverses its direction. Clicking a new column sorts
             ' it ascending.
             If mComparer.column = e.Column Then
@@ -682,8 +680,7 @@ Public Class PDIFieldMatcher
         ' The Field column shows the mapped property name, falling back to the column name when
         ' the map returns "". That displayed text is what gets saved as ElementName and what
         ' selectValue compares against.
-        Dim PDIElement As String = PropertyFieldMapManager.instance.PropertyName(row.Item("TABLE_NAME").ToString, row.Item("COLUMN_NAME").ToString)
-        Dim pdiElementName As String = PDIElement
+        Dim pdiElementName As String = PropertyFieldMapManager.instance.PropertyName(row.Item("TABLE_NAME").ToString, row.Item("COLUMN_NAME").ToString)
         If pdiElementName = "" Then pdiElementName = row.Item("COLUMN_NAME").ToString
 
         Dim lvi As New ListViewItem(New String() {row.Item("TABLE_NAME").ToString, pdiElementName, dataType, maxLength})

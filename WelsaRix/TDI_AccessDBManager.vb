@@ -91,7 +91,7 @@ Public Class TDI_AccessDBManager
 				' This counts rows queued in the data set, not rows confirmed written.
 				fieldsAddedCount += 1
 			Catch ex As Exception
-				jEventLogger.LogEvent("    Error on record " & jHelperMethods.nzStr(rec.PK & ": " & ex.Message, "", False))
+				jEventLogger.LogEvent("    Error on record " & rec.PK & ": " & ex.Message)
 			End Try
 		Next
 

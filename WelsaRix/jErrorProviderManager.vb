@@ -50,7 +50,7 @@ Public Class jErrorProviderManager
 
 #End Region
 
-#Region " Members "
+#Region " Methods "
     Public Sub SetWarning(ByVal control As System.Windows.Forms.Control, ByVal value As String)
         ' An empty message clears the control instead of showing an empty icon.
         If value = "" Then
@@ -175,7 +175,6 @@ Public Class jErrorProviderManager
         'If so, return true, else return whether the icon would extend past the parent's width.
 
         Dim pParent As Control = pControl.Parent
-        Dim pTouchedControl As Control = Nothing
         Dim pCandidate As Control
 
         For Each pCandidate In pParent.Controls
@@ -187,7 +186,6 @@ Public Class jErrorProviderManager
                 pCandidate.Right >= pControl.Right AndAlso                'Is not to the left of the left boundary of the control.
                 pCandidate.Top <= pControl.Bottom AndAlso                 'Is vertically above the bottom of pcontrol
                 pCandidate.Bottom >= pControl.Top Then                    'and   if it is below the top.
-                    pTouchedControl = pCandidate
                     ' The first match is enough; later siblings are not examined.
                     Return True
                 End If

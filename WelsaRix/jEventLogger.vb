@@ -80,11 +80,11 @@ Public Class jEventLogger
     End Sub
 
     Private Shared Sub WriteMessageToStream(ByVal message As String, ByVal sw As StreamWriter, ByVal pUseTimeStamp As Boolean)
-        Dim byteMessage As String = ""
+        Dim line As String = ""
         ' The timestamp uses the current culture's format and is separated from the text by a tab.
-        If pUseTimeStamp Then byteMessage = New String((Date.Now().ToString() & vbTab & message).ToCharArray())
-        If Not pUseTimeStamp Then byteMessage = New String(message.ToCharArray())
-        sw.WriteLine(byteMessage)
+        If pUseTimeStamp Then line = Date.Now().ToString() & vbTab & message
+        If Not pUseTimeStamp Then line = message
+        sw.WriteLine(line)
     End Sub
 
 

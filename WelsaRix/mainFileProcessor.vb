@@ -205,9 +205,7 @@ Public Class mainFileProcessor
             Dim pExcelConverterDLLName As String = ConfigManager.GetConfigValue("ExcelConverter", "StandardExcelToCSVConverter.dll")
 
             If Not File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExcelConverterDLLName)) Then
-                If Not File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExcelConverterDLLName)) Then
-                    Throw New Exception("Invalid installation. Could not find the specified ExcelToCSVConverter dll:" & pExcelConverterDLLName)
-                End If
+                Throw New Exception("Invalid installation. Could not find the specified ExcelToCSVConverter dll:" & pExcelConverterDLLName)
             End If
 
             Dim converter As ExcelToCSVConverter.ExcelToCSVConverter
