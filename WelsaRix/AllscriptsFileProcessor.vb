@@ -83,12 +83,12 @@ Public Class AllscriptsFileProcessor
 
     Public Overrides Function ProcessFile() As Boolean
 
-        Dim outputClientList As New CSV_Client("")
+        Dim blankClient As New CSV_Client("")
 
         'Check required fields
-        If Not RequiredFieldsAreConfigured(outputClientList) Then
+        If Not RequiredFieldsAreConfigured(blankClient) Then
             Dim fields As String = ""
-            For Each field As String In outputClientList.RequiredProperties
+            For Each field As String In blankClient.RequiredProperties
                 If fields.Length > 0 Then
                     fields &= ","
                 End If

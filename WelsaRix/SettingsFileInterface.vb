@@ -277,12 +277,12 @@ Public Class SettingsFileInterface
 
     Public Sub SetToolTips()
 
-        Dim ttt As String = "Moves files that have this search string in the file name. Wildcards (*) are allowed."
-        ttt &= vbCrLf
-        ttt &= " For example, using *client* moves any file with 'client' anywhere in the file name, while client* moves only files that begin with 'client'. "
+        Dim toolTipText As String = "Moves files that have this search string in the file name. Wildcards (*) are allowed."
+        toolTipText &= vbCrLf
+        toolTipText &= " For example, using *client* moves any file with 'client' anywhere in the file name, while client* moves only files that begin with 'client'. "
 
-        Me.GetToolTip.SetToolTip(Me.txtSearchFilter, ttt)
-        Me.GetToolTip.SetToolTip(Me.Label1, ttt)
+        Me.GetToolTip.SetToolTip(Me.txtSearchFilter, toolTipText)
+        Me.GetToolTip.SetToolTip(Me.Label1, toolTipText)
         Me.GetToolTip.SetToolTip(Me.CheckBox1, "Check if the first line of this file is a header record")
         Me.GetToolTip.SetToolTip(Me.lnkSampleFile, "Click to set template file")
     End Sub
@@ -491,11 +491,11 @@ Public Class SettingsFileInterface
 
         r("TableName") = "csv_setting"
         r("ElementName") = "UseHeaderRecord"
-        Dim up As String = "0"
+        Dim useHeader As String = "0"
         If CheckBox1.Checked = True Then
-            up = "1"
+            useHeader = "1"
         End If
-        r("ElementPosition") = up
+        r("ElementPosition") = useHeader
         r("DataType") = "String"
         ' Settings rows use -1 as MaxLength.
         r("MaxLength") = -1
